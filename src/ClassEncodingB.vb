@@ -1,0 +1,6 @@
+''' <summary>
+''' Declares no members and adds nothing to ClassEncoding.
+''' </summary>
+Public Class ClassEncodingB
+
+End Class
