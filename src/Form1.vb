@@ -4,6 +4,30 @@ Imports System.Security.Cryptography
 Imports System.Text
 Imports System.Windows.Forms
 
+''' <summary>
+''' The main window: the rule list (ListView1, with the selected rule's attributes in ListView2),
+''' the viewer (RichTextBox1) and the messages (RichTextBox2).
+''' </summary>
+Public Class Form1
+
+    ''' <summary>
+    ''' The content types 0 to 7 that ClassTag and ClassSetAttributeAndContent check, by number.
+    ''' </summary>
+    Private ReadOnly strTypeNames() As String = {"特になし", "数値のみ", "アルファベット", "アルファベット大文字",
+                                                 "アルファベット小文字", "全角文字列", "正規表現検索", "正規表現置換"}
+
+    ''' <summary>
+    ''' The number of a content type's name; a name that is not listed reads as 0, 特になし.
+    ''' </summary>
+    Public Function FuncConvertType(strType As String) As Integer
+        Return Math.Max(Array.IndexOf(strTypeNames, strType), 0)
+    End Function
+
+    Public Function FuncConvertType(intType As Integer) As String
+        Return strTypeNames(intType)
+    End Function
+End Class
+
 Public Class ListViewItemComparer2
     Implements IComparer
     Private _column As Integer

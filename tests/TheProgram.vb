@@ -1,0 +1,59 @@
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' Starts the program once, through its own entry point (My.MyApplication), on a thread of its
+''' own, and runs test code on that thread, where the program's default form instances live.
+''' </summary>
+Public Module TheProgram
+    Private frmMain As Form1
+
+    Public Function Run(Of T)(f As Func(Of Form1, T)) As T
+        SyncLock GetType(TheProgram)
+            If frmMain Is Nothing Then
+                Dim thread As New Thread(Sub() AppDomain.CurrentDomain.ExecuteAssembly(GetType(Form1).Assembly.Location))
+                thread.SetApartmentState(ApartmentState.STA)
+                thread.IsBackground = True
+                thread.Start()
+                Do Until frmMain IsNot Nothing AndAlso frmMain.IsHandleCreated AndAlso frmMain.Visible
+                    Thread.Sleep(100)
+                    frmMain = Application.OpenForms.OfType(Of Form1).FirstOrDefault()
+                Loop
+            End If
+        End SyncLock
+        Return frmMain.Invoke(Function() f(frmMain))
+    End Function
+
+    Public Sub Run(act As Action(Of Form1))
+        Run(Function(frm)
+                act(frm)
+                Return True
+            End Function)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next modal dialog that the program shows: once it is up, act gets it.
+    ''' </summary>
+    Public Sub Answer(act As Action(Of Form))
+        Dim tmr As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal)
+                                 If dlg Is Nothing Then Exit Sub
+                                 tmr.Stop()
+                                 act(dlg)
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next file dialog with strPath, as a user types it and presses its button.
+    ''' </summary>
+    Public Sub AnswerFileDialog(strPath As String)
+        Answer(Sub(dlg)
+                   Dim fd As Object = dlg.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
+                   Dim cmb As ComboBox = GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd)
+                   cmb.Text = strPath
+                   dlg.AcceptButton.PerformClick()
+               End Sub)
+    End Sub
+End Module
