@@ -22,6 +22,9 @@ Partial Class Form1
     'コード エディターを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.MenuStrip1 = New System.Windows.Forms.MenuStrip
+        Me.開くToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.チェックToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ListView1 = New System.Windows.Forms.ListView
         Me.ColumnHeader1 = New System.Windows.Forms.ColumnHeader
         Me.ColumnHeader2 = New System.Windows.Forms.ColumnHeader
@@ -46,7 +49,26 @@ Partial Class Form1
         Me.ColumnHeader20 = New System.Windows.Forms.ColumnHeader
         Me.RichTextBox1 = New System.Windows.Forms.RichTextBox
         Me.RichTextBox2 = New System.Windows.Forms.RichTextBox
+        Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
+        '
+        'MenuStrip1
+        '
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.開くToolStripMenuItem, Me.チェックToolStripMenuItem})
+        Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
+        Me.MenuStrip1.Name = "MenuStrip1"
+        Me.MenuStrip1.Size = New System.Drawing.Size(900, 24)
+        Me.MenuStrip1.TabIndex = 4
+        '
+        '開くToolStripMenuItem
+        '
+        Me.開くToolStripMenuItem.Name = "開くToolStripMenuItem"
+        Me.開くToolStripMenuItem.Text = "開く"
+        '
+        'チェックToolStripMenuItem
+        '
+        Me.チェックToolStripMenuItem.Name = "チェックToolStripMenuItem"
+        Me.チェックToolStripMenuItem.Text = "チェック"
         '
         'ListView1
         '
@@ -205,11 +227,19 @@ Partial Class Form1
         Me.Controls.Add(Me.RichTextBox1)
         Me.Controls.Add(Me.ListView2)
         Me.Controls.Add(Me.ListView1)
+        Me.Controls.Add(Me.MenuStrip1)
+        Me.MainMenuStrip = Me.MenuStrip1
         Me.Name = "Form1"
         Me.Text = "XMLタグチェッカー"
+        Me.MenuStrip1.ResumeLayout(False)
+        Me.MenuStrip1.PerformLayout()
         Me.ResumeLayout(False)
+        Me.PerformLayout()
 
     End Sub
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents 開くToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents チェックToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ListView1 As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader

@@ -26,6 +26,167 @@ Public Class Form1
     Public Function FuncConvertType(intType As Integer) As String
         Return strTypeNames(intType)
     End Function
+
+    ''' <summary>
+    ''' The text of the opened file, which the next check reads.
+    ''' </summary>
+    Public strText As String = ""
+
+    Private Sub 開くToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 開くToolStripMenuItem.Click
+        Dim ofd As New OpenFileDialog
+        ofd.Filter = "XMLファイル(*.xml;)|*.xml;|すべてのファイル(*.*)|*.*"
+        If ofd.ShowDialog() <> DialogResult.OK Then Exit Sub
+
+        Dim bytes() As Byte = System.IO.File.ReadAllBytes(ofd.FileName)
+        Dim enc As Encoding = ClassEncoding.DetectEncodingFromBOM(bytes)
+        If enc Is Nothing Then enc = ClassEncoding.GetCode(bytes)
+        If enc Is Nothing Then enc = Encoding.UTF8
+        ' GetString keeps a byte order mark as U+FEFF, which LoadXml would reject.
+        strText = enc.GetString(bytes).TrimStart(ChrW(&HFEFF))
+        RichTextBox1.Text = strText
+    End Sub
+
+    Private Sub チェックToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles チェックToolStripMenuItem.Click
+        ' The search dialog's snapshot of the viewer would be stale after the check.
+        If Form2.frm2Open Then Form2.FuncForm2Close()
+
+        arrayCs.Clear()
+        listStrRichTextBox.Clear()
+        listErrorMessage.Clear()
+        hashTableTagName2.Clear()
+        flagRootError = False
+        RichTextBox2.Clear()
+
+        ' ClassTag's constructor reads csTagList, so the rules are put in force before the parse.
+        FuncSetTagList()
+        If Not Func0b(strText, 0) Then
+            Func0(strText, 0)
+        End If
+        FuncShowResult()
+    End Sub
+
+    ''' <summary>
+    ''' The name a row of ListView1 is stored under: strEmptyTag2 reads as strEmptyTag on
+    ''' empty-tag rows, as ClassSerialize.Main saves it.
+    ''' </summary>
+    Private Function FuncStoredTagName(item As ListViewItem) As String
+        If item.SubItems(3).Text = "●" Then
+            Return item.SubItems(1).Text.Replace(strEmptyTag2, strEmptyTag)
+        End If
+        Return item.SubItems(1).Text
+    End Function
+
+    ''' <summary>
+    ''' Rebuilds csTagList.hashTag from ListView1 and hashTagNameAndStAttribute, and takes the
+    ''' root rule's name into strRootTagName.
+    ''' </summary>
+    Private Sub FuncSetTagList()
+        csTagList.hashTag.Clear()
+        strRootTagName = ""
+        For Each item As ListViewItem In ListView1.Items
+            Dim csTag As New ClassTagIncludeElements
+            csTag.strTagName = FuncStoredTagName(item)
+            csTag.flagYesNoElements = item.SubItems(2).Text <> "●"
+            csTag.tagType = FuncConvertType(item.SubItems(5).Text)
+            csTag.tagMaxLength = Val(item.SubItems(6).Text)
+            csTag.tagMinLength = Val(item.SubItems(7).Text)
+            csTag.tagStrMatch = item.SubItems(8).Text
+            csTag.tagStrReplace = item.SubItems(9).Text
+            [Enum].TryParse(item.SubItems(10).Text, csTag.tagRegexOptions)
+            If hashTagNameAndStAttribute.ContainsKey(csTag.strTagName) Then
+                For Each st As stAttribute In hashTagNameAndStAttribute(csTag.strTagName)
+                    Dim csElement As New ClassTagElementsType
+                    csElement.strTagName = csTag.strTagName
+                    csElement.strElementName = st.attributeName
+                    csElement.intType = st.intType
+                    csElement.intMaxLength = st.intMaxLen
+                    csElement.intMinLength = st.intMinLen
+                    csElement.flagUpLowDifference = st.flagUpLowDifference
+                    csElement.intRadioButton = st.intRadioButton
+                    csElement.strMatch = st.strMatch
+                    csElement.strReplace = st.strReplace
+                    csElement.regexOptions = st.regexOptions
+                    csTag.hashTag(csElement.strElementName) = csElement
+                Next
+            End If
+            csTagList.hashTag(csTag.strTagName) = csTag
+            If item.SubItems(4).Text = "●" Then strRootTagName = csTag.strTagName
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows each record of listStrRichTextBox on a line of RichTextBox1, after its line number
+    ''' in 5 digits and a space, red for an error and blue for a replacement, and lists the
+    ''' messages in RichTextBox2 after what Func0b wrote there.
+    ''' </summary>
+    Private Sub FuncShowResult()
+        Dim cls1 As New classRichTextBox1
+        Dim cls2 As New classRichTextBox2
+        cls2.RichTextBox2.Append(RichTextBox2.Text.Replace(vbCrLf, vbLf))
+        For Each tg As ClassTag In listStrRichTextBox
+            cls1.idx += 1
+            Dim strNo As String = cls1.idx.ToString("00000")
+            Dim colorLine As Color = Color.Black
+            If tg.flagNoPairTag OrElse tg.flagContentsError OrElse tg.flagTagNameError _
+                OrElse tg.csAttribute.flagContentsError OrElse tg.csAttribute.flagDoubleRegister _
+                OrElse Not tg.csAttribute.flagCorrectPartsOrder OrElse tg.intKinds = intKindsErrorMAX - 1 Then
+                colorLine = Color.Red
+            ElseIf tg.flagReplace OrElse tg.csAttribute.flagReplace Then
+                colorLine = Color.Blue
+            End If
+            FuncAddLine(cls1.RichTextBox1b2, cls1.lst, strNo & " ", If(String.IsNullOrEmpty(tg.strWole), tg.strErr, tg.strWole), colorLine)
+
+            Dim listMessage As New List(Of String)(tg.listErrMessage)
+            For Each csSet As ClassSetAttributeAndContent In tg.csAttribute.listCsSetAttributeAndContent
+                listMessage.AddRange(csSet.listErrMessage)
+            Next
+            If tg.flagNoPairTag Then
+                listMessage.Add("  タグ「" & tg.strTagName & "」に対になるタグがありません")
+            End If
+            If Not tg.csAttribute.flagCorrectPartsOrder Then
+                listMessage.Add("  タグ「" & tg.strTagName & "」の属性の並び（属性名=""値""）が正しくありません")
+            End If
+            For Each strMessage As String In listMessage
+                FuncAddLine(cls2.RichTextBox2, cls2.lst, strNo & "行目", strMessage.Replace(strEmptyTag, strEmptyTag2), colorLine)
+            Next
+        Next
+        For Each strMessage As String In listErrorMessage
+            FuncAddLine(cls2.RichTextBox2, cls2.lst, "", strMessage, Color.Red)
+        Next
+        If flagRootError Then
+            FuncAddLine(cls2.RichTextBox2, cls2.lst, "", "ルートタグが「" & strRootTagName.Replace(strEmptyTag, strEmptyTag2) & "」ではありません", Color.Red)
+        End If
+        If cls2.RichTextBox2.Length = 0 Then
+            FuncAddLine(cls2.RichTextBox2, cls2.lst, "", "エラーは見つかりませんでした", Color.Black)
+        End If
+
+        FuncSetText(RichTextBox1, cls1.RichTextBox1b2, cls1.lst)
+        FuncSetText(RichTextBox2, cls2.RichTextBox2, cls2.lst)
+    End Sub
+
+    ''' <summary>
+    ''' Adds strHead and strLine as one line to sb, with a range in colorLine over strLine unless
+    ''' it is black.
+    ''' </summary>
+    Private Sub FuncAddLine(sb As StringBuilder, lst As List(Of classRichTextBox1Rtf), strHead As String, strLine As String, colorLine As Color)
+        If colorLine <> Color.Black Then
+            Dim rtf As New classRichTextBox1Rtf
+            rtf.intStart = sb.Length + strHead.Length
+            rtf.intLength = strLine.Length
+            rtf.color = colorLine
+            lst.Add(rtf)
+        End If
+        sb.Append(strHead).Append(strLine).Append(vbLf)
+    End Sub
+
+    Private Sub FuncSetText(rtb As RichTextBox, sb As StringBuilder, lst As List(Of classRichTextBox1Rtf))
+        rtb.Text = sb.ToString()
+        For Each rtf As classRichTextBox1Rtf In lst
+            rtb.Select(rtf.intStart, rtf.intLength)
+            rtb.SelectionColor = rtf.color
+        Next
+        rtb.Select(0, 0)
+    End Sub
 End Class
 
 Public Class ListViewItemComparer2

@@ -226,13 +226,15 @@ Module Module2
 
             If Not strRootTagName Is Nothing Then
                 If strRootTagName.Length > 0 Then
-                    ' Kinds 2 to intKindsMAX / 2 are read as opening kinds. The first such name is
-                    ' kept as the read root, and every later one overwrites strRootTageOfePair,
-                    ' which ends as the last such name in the list.
+                    ' Kinds 2 to intKindsMAX / 2 are read as opening kinds and the first such name
+                    ' is kept as the read root. Every closing kind above that overwrites
+                    ' strRootTageOfePair, which ends as the root's closing tag, the last in the list.
                     If listStrRichTextBox(index2).intKinds >= 2 AndAlso listStrRichTextBox(index2).intKinds <= intKindsMAX / 2 Then
                         If strRootTagOfRead.Length = 0 Then
                             strRootTagOfRead = listStrRichTextBox(index2).strTagName
-                        Else
+                        End If
+                    Else
+                        If listStrRichTextBox(index2).intKinds > intKindsMAX / 2 Then
                             strRootTageOfePair = listStrRichTextBox(index2).strTagName
 
                         End If
@@ -258,8 +260,8 @@ Module Module2
 
             If strRootTagName.Length > 0 Then
 
-                ' The root error is set when the stored name differs from either the first or the
-                ' last opening-range name found above.
+                ' The root error is set when the stored name differs from either the root's
+                ' opening or its closing tag found above.
                 If strRootTagName <> strRootTagOfRead OrElse strRootTagName <> strRootTageOfePair Then
 
                     flagRootError = True
