@@ -25,6 +25,8 @@ Partial Class Form1
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip
         Me.開くToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.チェックToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.設定の保存ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.設定の読込ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ListView1 = New System.Windows.Forms.ListView
         Me.ColumnHeader1 = New System.Windows.Forms.ColumnHeader
         Me.ColumnHeader2 = New System.Windows.Forms.ColumnHeader
@@ -54,7 +56,7 @@ Partial Class Form1
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.開くToolStripMenuItem, Me.チェックToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.開くToolStripMenuItem, Me.チェックToolStripMenuItem, Me.設定の保存ToolStripMenuItem, Me.設定の読込ToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(900, 24)
@@ -69,6 +71,16 @@ Partial Class Form1
         '
         Me.チェックToolStripMenuItem.Name = "チェックToolStripMenuItem"
         Me.チェックToolStripMenuItem.Text = "チェック"
+        '
+        '設定の保存ToolStripMenuItem
+        '
+        Me.設定の保存ToolStripMenuItem.Name = "設定の保存ToolStripMenuItem"
+        Me.設定の保存ToolStripMenuItem.Text = "設定の保存"
+        '
+        '設定の読込ToolStripMenuItem
+        '
+        Me.設定の読込ToolStripMenuItem.Name = "設定の読込ToolStripMenuItem"
+        Me.設定の読込ToolStripMenuItem.Text = "設定の読込"
         '
         'ListView1
         '
@@ -240,6 +252,8 @@ Partial Class Form1
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents 開くToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents チェックToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 設定の保存ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 設定の読込ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ListView1 As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader

@@ -28,6 +28,92 @@ Public Class Form1
     End Function
 
     ''' <summary>
+    ''' Column 0 sorts by number, from the largest and from the smallest in turn.
+    ''' </summary>
+    Private flagSortDescending As Boolean = False
+
+    ''' <summary>
+    ''' Shows the rules in csTagList, ClassTagList's built-in ones, in ListView1 and
+    ''' hashTagNameAndStAttribute, in the form that ClassSerialize reads and Main1b writes.
+    ''' </summary>
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        For Each entry As DictionaryEntry In csTagList.hashTag
+            Dim strTagName As String = entry.Key
+            Dim csTag As ClassTagIncludeElements = entry.Value
+            Dim item As ListViewItem = ListView1.Items.Add((ListView1.Items.Count + 1).ToString)
+            item.SubItems.Add(strTagName.Replace(strEmptyTag, strEmptyTag2))
+            item.SubItems.Add(If(csTag.flagYesNoElements, "", "●"))
+            item.SubItems.Add(If(strTagName.Contains(strEmptyTag), "●", ""))
+            item.SubItems.Add("")
+            item.SubItems.Add(FuncConvertType(csTag.tagType))
+            item.SubItems.Add(csTag.tagMaxLength.ToString)
+            item.SubItems.Add(csTag.tagMinLength.ToString)
+            item.SubItems.Add(csTag.tagStrMatch)
+            item.SubItems.Add(csTag.tagStrReplace)
+            item.SubItems.Add(csTag.tagRegexOptions.ToString)
+
+            Dim listSt As New List(Of stAttribute)
+            For Each entryElement As DictionaryEntry In csTag.hashTag
+                Dim csElement As ClassTagElementsType = entryElement.Value
+                Dim st As stAttribute = Nothing
+                st.tagName = strTagName
+                st.attributeName = csElement.strElementName
+                st.intType = csElement.intType
+                st.intMaxLen = csElement.intMaxLength
+                st.intMinLen = csElement.intMinLength
+                st.flagUpLowDifference = csElement.flagUpLowDifference
+                st.intRadioButton = csElement.intRadioButton
+                st.strMatch = csElement.strMatch
+                st.strReplace = csElement.strReplace
+                st.regexOptions = csElement.regexOptions
+                listSt.Add(st)
+            Next
+            hashTagNameAndStAttribute.Add(strTagName, listSt)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Lists the attribute rules of the selected tag in ListView2.
+    ''' </summary>
+    Private Sub ListView1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListView1.SelectedIndexChanged
+        ListView2.Items.Clear()
+        If ListView1.SelectedItems.Count = 0 Then Exit Sub
+        Dim strTagName As String = FuncStoredTagName(ListView1.SelectedItems(0))
+        If Not hashTagNameAndStAttribute.ContainsKey(strTagName) Then Exit Sub
+        For Each st As stAttribute In hashTagNameAndStAttribute(strTagName)
+            ListView2.Items.Add(New ListViewItem(New String() {st.attributeName, FuncConvertType(st.intType),
+                                                               st.intMaxLen.ToString, st.intMinLen.ToString,
+                                                               If(st.flagUpLowDifference, "●", ""),
+                                                               If(st.intRadioButton = 0, "一致", "不一致"),
+                                                               st.strMatch, st.strReplace, st.regexOptions.ToString}))
+        Next
+    End Sub
+
+    Private Sub ListView1_ColumnClick(sender As Object, e As ColumnClickEventArgs) Handles ListView1.ColumnClick
+        If e.Column = 0 Then
+            flagSortDescending = Not flagSortDescending
+            If flagSortDescending Then
+                ListView1.ListViewItemSorter = New ListViewItemComparerInt(0)
+            Else
+                ListView1.ListViewItemSorter = New ListViewItemComparer2Int(0)
+            End If
+        Else
+            ListView1.ListViewItemSorter = New ListViewItemComparer2(e.Column)
+        End If
+        ' Setting a sorter sorts the rows once. ClassSerialize.Main1b sets rows by index right after
+        ' adding them, so no sorter stays set.
+        ListView1.ListViewItemSorter = Nothing
+    End Sub
+
+    Private Sub 設定の保存ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 設定の保存ToolStripMenuItem.Click
+        ClassSerialize.Main()
+    End Sub
+
+    Private Sub 設定の読込ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 設定の読込ToolStripMenuItem.Click
+        ClassSerialize.Main1b()
+    End Sub
+
+    ''' <summary>
     ''' The text of the opened file, which the next check reads.
     ''' </summary>
     Public strText As String = ""
