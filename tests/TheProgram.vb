@@ -1,6 +1,9 @@
 Imports System.Reflection
 Imports System.Threading
 
+' The program's state is shared, so the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Starts the program once, through its own entry point (My.MyApplication), on a thread of its
 ''' own, and runs test code on that thread, where the program's default form instances live.
@@ -44,6 +47,16 @@ Public Module TheProgram
                              End Sub
         tmr.Start()
     End Sub
+
+    ''' <summary>
+    ''' Writes strText to a new file in the temporary folder, in enc (UTF-8 without a byte order
+    ''' mark when none is given), and returns its path.
+    ''' </summary>
+    Public Function NewFile(strText As String, Optional enc As Text.Encoding = Nothing) As String
+        Dim strPath As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        IO.File.WriteAllText(strPath, strText, If(enc, New Text.UTF8Encoding(False)))
+        Return strPath
+    End Function
 
     ''' <summary>
     ''' Answers the next file dialog with strPath, as a user types it and presses its button.
