@@ -1,18 +1,5 @@
 Public Class CheckTests
 
-    ''' <summary>
-    ''' Opens strPath with the open command, runs the check command and returns the viewer's and
-    ''' the messages' text.
-    ''' </summary>
-    Private Function OpenAndCheck(strPath As String) As String()
-        Return Run(Function(frm)
-                       AnswerFileDialog(strPath)
-                       frm.開くToolStripMenuItem.PerformClick()
-                       frm.チェックToolStripMenuItem.PerformClick()
-                       Return New String() {frm.RichTextBox1.Text, frm.RichTextBox2.Text}
-                   End Function)
-    End Function
-
     Private Function ColorAt(strFind As String) As Color
         Return Run(Function(frm)
                        frm.RichTextBox1.Select(frm.RichTextBox1.Text.IndexOf(strFind), 1)

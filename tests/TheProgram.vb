@@ -59,6 +59,19 @@ Public Module TheProgram
     End Function
 
     ''' <summary>
+    ''' Opens strPath with the open command, runs the check command and returns the viewer's and
+    ''' the messages' text.
+    ''' </summary>
+    Public Function OpenAndCheck(strPath As String) As String()
+        Return Run(Function(frm)
+                       AnswerFileDialog(strPath)
+                       frm.開くToolStripMenuItem.PerformClick()
+                       frm.チェックToolStripMenuItem.PerformClick()
+                       Return New String() {frm.RichTextBox1.Text, frm.RichTextBox2.Text}
+                   End Function)
+    End Function
+
+    ''' <summary>
     ''' Answers the next file dialog with strPath, as a user types it and presses its button.
     ''' </summary>
     Public Sub AnswerFileDialog(strPath As String)
