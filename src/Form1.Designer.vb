@@ -27,6 +27,8 @@ Partial Class Form1
         Me.チェックToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.設定の保存ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.設定の読込ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.検索ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.バージョン情報ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ListView1 = New System.Windows.Forms.ListView
         Me.ColumnHeader1 = New System.Windows.Forms.ColumnHeader
         Me.ColumnHeader2 = New System.Windows.Forms.ColumnHeader
@@ -56,7 +58,7 @@ Partial Class Form1
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.開くToolStripMenuItem, Me.チェックToolStripMenuItem, Me.設定の保存ToolStripMenuItem, Me.設定の読込ToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.開くToolStripMenuItem, Me.チェックToolStripMenuItem, Me.設定の保存ToolStripMenuItem, Me.設定の読込ToolStripMenuItem, Me.検索ToolStripMenuItem, Me.バージョン情報ToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(900, 24)
@@ -81,6 +83,16 @@ Partial Class Form1
         '
         Me.設定の読込ToolStripMenuItem.Name = "設定の読込ToolStripMenuItem"
         Me.設定の読込ToolStripMenuItem.Text = "設定の読込"
+        '
+        '検索ToolStripMenuItem
+        '
+        Me.検索ToolStripMenuItem.Name = "検索ToolStripMenuItem"
+        Me.検索ToolStripMenuItem.Text = "検索"
+        '
+        'バージョン情報ToolStripMenuItem
+        '
+        Me.バージョン情報ToolStripMenuItem.Name = "バージョン情報ToolStripMenuItem"
+        Me.バージョン情報ToolStripMenuItem.Text = "バージョン情報"
         '
         'ListView1
         '
@@ -254,6 +266,8 @@ Partial Class Form1
     Friend WithEvents チェックToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 設定の保存ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 設定の読込ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 検索ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents バージョン情報ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ListView1 As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader

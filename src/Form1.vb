@@ -201,6 +201,22 @@ Public Class Form1
     End Sub
 
     ''' <summary>
+    ''' Shows the search dialog, modeless, as the default instance that Form2.FuncForm2Close
+    ''' closes; an open one comes to the front instead.
+    ''' </summary>
+    Private Sub 検索ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 検索ToolStripMenuItem.Click
+        If Form2.frm2Open Then
+            Form2.Activate()
+        Else
+            Form2.Show(Me)
+        End If
+    End Sub
+
+    Private Sub バージョン情報ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles バージョン情報ToolStripMenuItem.Click
+        frmVersion.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>
     ''' Shows each record of listStrRichTextBox on a line of RichTextBox1, after its line number
     ''' in 5 digits and a space, red for an error and blue for a replacement, and lists the
     ''' messages in RichTextBox2 after what Func0b wrote there.
