@@ -129,6 +129,7 @@ Public Class Form1
         If enc Is Nothing Then enc = Encoding.UTF8
         ' GetString keeps a byte order mark as U+FEFF, which LoadXml would reject.
         strText = enc.GetString(bytes).TrimStart(ChrW(&HFEFF))
+        If Form2.frm2Open Then Form2.FuncForm2Close()
         RichTextBox1.Text = strText
     End Sub
 

@@ -74,6 +74,19 @@ Public Class SearchAndVersionTests
     End Sub
 
     <Fact>
+    Public Sub OpeningAFileClosesTheSearchAndShowsTheNewFile()
+        OpenAndCheck(NewFile(strXml))
+        Dim strPath As String = NewFile("<TreeView>" & vbLf & "<node text=""new""/>" & vbLf & "</TreeView>")
+        Dim strShown As String() = Run(Function(frm)
+                                           OpenSearch(frm)
+                                           AnswerFileDialog(strPath)
+                                           frm.開くToolStripMenuItem.PerformClick()
+                                           Return {Application.OpenForms.OfType(Of Form2).Count().ToString, frm.RichTextBox1.Text}
+                                       End Function)
+        Assert.Equal({"0", "<TreeView>" & vbLf & "<node text=""new""/>" & vbLf & "</TreeView>"}, strShown)
+    End Sub
+
+    <Fact>
     Public Sub VersionInformationShowsTheProductAndVersion()
         Dim strTexts As String() = Run(Function(frm)
                                            Dim strShown As String() = Nothing
