@@ -233,11 +233,9 @@ Module Module2
                         If strRootTagOfRead.Length = 0 Then
                             strRootTagOfRead = listStrRichTextBox(index2).strTagName
                         End If
-                    Else
-                        If listStrRichTextBox(index2).intKinds > intKindsMAX / 2 Then
-                            strRootTageOfePair = listStrRichTextBox(index2).strTagName
+                    ElseIf listStrRichTextBox(index2).intKinds > intKindsMAX / 2 Then
+                        strRootTageOfePair = listStrRichTextBox(index2).strTagName
 
-                        End If
                     End If
                 End If
             End If
