@@ -76,14 +76,15 @@ Public Class SearchAndVersionTests
     <Fact>
     Public Sub OpeningAFileClosesTheSearchAndShowsTheNewFile()
         OpenAndCheck(NewFile(strXml))
-        Dim strPath As String = NewFile("<TreeView>" & vbLf & "<node text=""new""/>" & vbLf & "</TreeView>")
+        Dim strNew As String = "<TreeView>" & vbLf & "<node text=""new""/>" & vbLf & "</TreeView>"
+        Dim strPath As String = NewFile(strNew)
         Dim strShown As String() = Run(Function(frm)
                                            OpenSearch(frm)
                                            AnswerFileDialog(strPath)
                                            frm.開くToolStripMenuItem.PerformClick()
                                            Return {Application.OpenForms.OfType(Of Form2).Count().ToString, frm.RichTextBox1.Text}
                                        End Function)
-        Assert.Equal({"0", "<TreeView>" & vbLf & "<node text=""new""/>" & vbLf & "</TreeView>"}, strShown)
+        Assert.Equal({"0", strNew}, strShown)
     End Sub
 
     <Fact>
