@@ -150,9 +150,7 @@ Public Class ClassSetAttributeAndContent
                     Return False
                 End If
         End Select
-        ' Reached on success too, so this method returns False even when nothing failed; read
-        ' flagContentsError instead.
-        Return False
+        Return True
     End Function
 
     ''' <summary>

@@ -118,6 +118,7 @@ Public Class ClassTag
 
             End If
         End If
+        Return True
     End Function
     '📓ーーーーーーーーーーーーーーーーーーーーーーーーーーーーーーーーーーーーー📓
     '📓　アルファベットだけのチェック　📓
