@@ -137,6 +137,12 @@ Public Class ClassTagAttribute
         Dim strRemain As String = text
         Do While strRemain.Length > 0
             If Char.IsWhiteSpace(strRemain(0)) Or strRemain(0) = vbTab Then
+                ' Whitespace inside an open value belongs to the value and is kept char by char.
+                If listParts.Last.intAttributeKinds = 3 Then
+                    listParts.Last.strAttriButePartsContents &= strRemain(0)
+                    strRemain = Mid(strRemain, 2)
+                    Continue Do
+                End If
                 If FuncOneCharErase(strRemain) Then
                     Continue Do
                 End If
@@ -204,6 +210,11 @@ Public Class ClassTagAttribute
         Dim strRemain As String = text
         Do While strRemain.Length > 0
             If Char.IsWhiteSpace(strRemain(0)) Or strRemain(0) = vbTab Then
+                If listParts.Last.intAttributeKinds = 3 Then
+                    listParts.Last.strAttriButePartsContents &= strRemain(0)
+                    strRemain = Mid(strRemain, 2)
+                    Continue Do
+                End If
                 If FuncOneCharErase(strRemain) Then
                     Continue Do
                 End If

@@ -118,9 +118,12 @@ Public Class RuleTests
     Public Sub AttributeOrderAndDoubles()
         SetRule(0)
         Dim csAttribute As New ClassTagAttribute With {.strTagName = "a"}
-        csAttribute.FuncParseElement2(" v=""abc"" w='xy'>")
+        csAttribute.FuncParseElement2(" v=""abc"" w='x  y'>")
         Assert.True(csAttribute.flagCorrectPartsOrder)
-        Assert.Equal({"abc", "xy"}, csAttribute.listCsSetAttributeAndContent.Select(Function(c) c.strContents))
+        Assert.Equal({"abc", "x  y"}, csAttribute.listCsSetAttributeAndContent.Select(Function(c) c.strContents))
+        csAttribute = New ClassTagAttribute With {.strTagName = "a"}
+        csAttribute.FuncParseElement(" v=""a b"">")
+        Assert.Equal("a b", csAttribute.listCsSetAttributeAndContent.Single().strContents)
 
         csAttribute = New ClassTagAttribute With {.strTagName = "a"}
         csAttribute.FuncParseElement2(" v=""abc"" ,w=""x"">")
