@@ -322,9 +322,9 @@ Public Class ListViewItemComparerInt
         Dim item2 As ListViewItem = CType(y, ListViewItem)
         ' A larger value returns -1 and comes first: 10, 5, 2. Integer.Parse throws on empty,
         ' non-numeric or out-of-range text, and that aborts the sort.
-        If Integer.Parse(item1.Text) > Integer.Parse(item2.Text) Then
+        If Integer.Parse(item1.SubItems(_column).Text) > Integer.Parse(item2.SubItems(_column).Text) Then
             returnVal = -1
-        ElseIf Integer.Parse(item1.Text) < Integer.Parse(item2.Text) Then
+        ElseIf Integer.Parse(item1.SubItems(_column).Text) < Integer.Parse(item2.SubItems(_column).Text) Then
             returnVal = 1
         Else
             returnVal = 0
@@ -350,9 +350,9 @@ Public Class ListViewItemComparer2Int
         Dim item2 As ListViewItem = CType(y, ListViewItem)
         ' A smaller value comes first: 2, 5, 10. Text must parse as an Integer, as in the
         ' comparer above.
-        If Integer.Parse(item1.Text) > Integer.Parse(item2.Text) Then
+        If Integer.Parse(item1.SubItems(_column).Text) > Integer.Parse(item2.SubItems(_column).Text) Then
             returnVal = 1
-        ElseIf Integer.Parse(item1.Text) < Integer.Parse(item2.Text) Then
+        ElseIf Integer.Parse(item1.SubItems(_column).Text) < Integer.Parse(item2.SubItems(_column).Text) Then
             returnVal = -1
         Else
             returnVal = 0

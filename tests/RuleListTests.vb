@@ -72,6 +72,9 @@ Public Class RuleListTests
         Assert.Equal({"3", "2", "1"}, strOrders(0))
         Assert.Equal({"1", "2", "3"}, strOrders(1))
         Assert.Equal({"TreeView", "node（空タグ）", "node"}, strOrders(2))
+        Dim itemA As New ListViewItem({"1", "5"}), itemB As New ListViewItem({"2", "3"})
+        Assert.Equal(-1, New ListViewItemComparerInt(1).Compare(itemA, itemB))
+        Assert.Equal(1, New ListViewItemComparer2Int(1).Compare(itemA, itemB))
     End Sub
 
     <Fact>
