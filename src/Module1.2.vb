@@ -209,6 +209,10 @@ Module Module1
                     Dim ii As Integer = i + 1
                     Dim iikindsIn As Integer = CType(arr2(i - 1), ClassTag).intKinds
                     Dim iBf As Integer = i - 1
+                    If ii >= arr2.Count Then
+                        flagErr = True
+                        Return False
+                    End If
                     While CType(arr2(ii), ClassTag).intKinds = 0 Or CType(arr2(ii), ClassTag).intKinds = 1
                         ii = ii + 1
                         If ii >= arr2.Count Then
@@ -239,7 +243,7 @@ Module Module1
                     ' Kind 999 is never paired.
                     Return False
                 End If
-                If CType(arr2(i), ClassTag).intKinds < CType(arr2(i + 1), ClassTag).intKinds Then
+                If i + 1 < arr2.Count AndAlso CType(arr2(i), ClassTag).intKinds < CType(arr2(i + 1), ClassTag).intKinds Then
                     If (CType(arr2(i), ClassTag).intKinds + CType(arr2(i + 1), ClassTag).intKinds = intKindsMAX) Then
 
                         If FuncDeleteFromArrayList(arr2, i, i + 1) = True Then

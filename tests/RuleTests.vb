@@ -159,6 +159,12 @@ Public Class RuleTests
         Assert.Empty(UnpairedTags("<a><b>"))
         Assert.Empty(UnpairedTags("<a>x>y</a>"))
         Assert.Equal(intKindsErrorMAX - 1, listStrRichTextBox(1).intKinds)
+        Dispose()
+        Dim tgOpen As New ClassTag With {.intKinds = 2, .intNo = 0}
+        listStrRichTextBox.Add(tgOpen)
+        Assert.False(FuncCheckConsistencyXML(New ArrayList From {tgOpen}))
+        Assert.True(tgOpen.flagNoPairTag)
+        Assert.False(FuncCheckConsistencyXML(New ArrayList From {New ClassTag With {.intKinds = 2}, New ClassTag With {.intKinds = 1}}))
     End Sub
 
     <Fact>
