@@ -112,6 +112,9 @@ Public Class ClassSerialize
                         If tagRegexOptions.HasFlag(RegexOptions.IgnoreCase) Then
                             optionsString += "IgnoreCase "
                         End If
+                        If tagRegexOptions.HasFlag(RegexOptions.Multiline) Then
+                            optionsString += "Multiline "
+                        End If
                         If tagRegexOptions.HasFlag(RegexOptions.Singleline) Then
                             optionsString += "Singleline "
                         End If
@@ -232,6 +235,9 @@ Public Class ClassSerialize
                         Dim optionsFromString As RegexOptions = RegexOptions.None
                         If strRegexOptions.Contains("IgnoreCase") Then
                             optionsFromString = optionsFromString Or RegexOptions.IgnoreCase
+                        End If
+                        If strRegexOptions.Contains("Multiline") Then
+                            optionsFromString = optionsFromString Or RegexOptions.Multiline
                         End If
                         If strRegexOptions.Contains("Singleline") Then
                             optionsFromString = optionsFromString Or RegexOptions.Singleline

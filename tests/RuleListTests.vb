@@ -83,7 +83,7 @@ Public Class RuleListTests
                                                Dim strOriginal As String = Save(frm)
                                                Dim listSt As List(Of stAttribute) = hashTagNameAndStAttribute("node")
                                                Dim st As stAttribute = listSt(0)
-                                               st.regexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline Or RegexOptions.CultureInvariant
+                                               st.regexOptions = RegexOptions.IgnoreCase Or RegexOptions.Multiline Or RegexOptions.Singleline Or RegexOptions.CultureInvariant
                                                listSt(0) = st
                                                Dim strBefore As String() = Rows(frm.ListView1, 1).Concat(Attributes()).ToArray()
                                                Load(frm, Save(frm))
@@ -92,7 +92,7 @@ Public Class RuleListTests
                                                Return {strBefore, strAfter, Rows(frm.ListView1, 1).Concat(Attributes()).ToArray()}
                                            End Function)
         Assert.Equal(strResults(0), strResults(1))
-        Assert.Contains("|IgnoreCase, Singleline, CultureInvariant", String.Join(vbLf, strResults(1)))
+        Assert.Contains("|IgnoreCase, Multiline, Singleline, CultureInvariant", String.Join(vbLf, strResults(1)))
         Assert.DoesNotContain("|IgnoreCase", String.Join(vbLf, strResults(2)))
     End Sub
 
