@@ -416,6 +416,8 @@ Module Module2
                                 csTagB.intKinds = hashTableTagName2(csTagB.strTagName)
                                 csTagB.flagRequired = False
                             End If
+                        Else
+                            csTagB.intKinds = csTagB.hashTableTagName(csTagB.strTagName)
                         End If
 
                         listStrRichTextBox.Add(csTagB)
