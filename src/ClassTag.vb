@@ -47,18 +47,18 @@ Public Class ClassTag
                     flagContentsError = True
                     Return False
                 End If
-                Dim longResult As Long
-                ' Values that IsNumeric accepts but Long.TryParse does not, such as "1.5", reach
-                ' here and skip the range checks.
-                If Long.TryParse(strErr, longResult) Then
+                Dim dblResult As Double
+                ' Parsed as Double, so decimal and grouped numbers such as "1.5" and "1,000" are
+                ' range checked too.
+                If Double.TryParse(strErr, dblResult) Then
                     'ーーー値が大きすぎる場合ーーー
-                    If longResult > cs.tagMaxLength Then
+                    If dblResult > cs.tagMaxLength Then
                         listErrMessage.Add("  タグ名「" & If(strTagName(0) = "/", strTagName.Substring(1, strTagName.Length - 1), strTagName) + "」の値が" + cs.tagMaxLength.ToString() + "より大きいです")
                         flagContentsError = True
                         Return False
                     End If
                     'ーーー値が小さすぎる場合ーーー
-                    If longResult < cs.tagMinLength Then
+                    If dblResult < cs.tagMinLength Then
                         listErrMessage.Add("  タグ名「" & If(strTagName(0) = "/", strTagName.Substring(1, strTagName.Length - 1), strTagName) + "」の値が" + cs.tagMinLength.ToString() + "より小さいです")
                         flagContentsError = True
                         Return False

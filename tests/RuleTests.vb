@@ -53,6 +53,7 @@ Public Class RuleTests
         Assert.False(TagContents(1, "3").flagContentsError)
         Assert.True(TagContents(1, "x").flagContentsError)
         Assert.Equal("  タグ名「a」の値が5より大きいです", TagContents(1, "9").listErrMessage.Single())
+        Assert.Equal("  タグ名「a」の値が5より大きいです", TagContents(1, "9.5").listErrMessage.Single())
         Assert.False(TagContents(2, "abC").flagContentsError)
         Assert.True(TagContents(2, "ａｂｃ").flagContentsError)
         Assert.False(TagContents(3, "ABC").flagContentsError)
