@@ -56,12 +56,13 @@ Public Class ClassEncoding
         For i As Integer = 0 To n - 1
             b1 = bytes(i)
             ' Any byte 0-6, DEL or FF marks the data as binary. Only a 00 followed by a byte up to
-            ' 7F is taken as UTF-16 instead.
+            ' 7F is taken as UTF-16 instead: big-endian when the 00 is at an even offset, as in
+            ' 00 3C for "<", little-endian when it is at an odd one, as in 3C 00.
             If b1 <= 6 OrElse b1 = &H7F OrElse b1 = 255 Then
                 flagUnicodeBi = True
                 'UCS-2BE (or BOMなしUCS-2LE) (or ...LE)
                 If b1 = &H0 AndAlso i < n - 1 AndAlso bytes(i + 1) <= &H7F Then
-                    Return Encoding.Unicode
+                    Return If(i Mod 2 = 0, Encoding.BigEndianUnicode, Encoding.Unicode)
                 End If
             End If
         Next i

@@ -33,6 +33,8 @@ Public Class CheckTests
         Dim strXml As String = "<TreeView><node text=""日本語のテキスト""/></TreeView>"
         OpenAndCheck(NewFile(strXml, Text.Encoding.GetEncoding(932)))
         Assert.Equal(strXml, Run(Function(frm) frm.strText))
+        OpenAndCheck(NewFile(strXml, New Text.UnicodeEncoding(True, False)))
+        Assert.Equal(strXml, Run(Function(frm) frm.strText))
         Dim result = OpenAndCheck(NewFile(strXml, New Text.UnicodeEncoding(True, True)))
         Assert.Equal(strXml, Run(Function(frm) frm.strText))
         Assert.Equal("エラーは見つかりませんでした" & vbLf, result(1))
