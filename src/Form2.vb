@@ -156,6 +156,8 @@ Public Class Form2
                                 Me.Label1.Text = "0件見つかりました"
                                 Me.Label2.Text = "0/0"
                                 lstResult.Clear()
+                                rtbFind.Dispose()
+                                Form1.RichTextBox1.ResumeLayout()
                                 Exit Sub
                             Else
                                 Exit Do
@@ -177,6 +179,7 @@ Public Class Form2
         Form1.RichTextBox1.Rtf = rtbFind.Rtf
 
         rtbFind.ResumeLayout()
+        rtbFind.Dispose()
         Form1.RichTextBox1.ResumeLayout()
 
         If cntFind > 0 Then
