@@ -170,9 +170,10 @@ Public Class ClassSerialize
             Form1.ListView2.Items.Clear()
 
             Dim serializer = New Xml.Serialization.XmlSerializer(GetType(ClassSaveXML()))
-            Dim sr = New System.IO.StreamReader(strFilePath, New System.Text.UTF8Encoding(False))
-            Dim clsSerialize() As ClassSaveXML = serializer.Deserialize(sr)
-            sr.Close()
+            Dim clsSerialize() As ClassSaveXML
+            Using sr = New System.IO.StreamReader(strFilePath, New System.Text.UTF8Encoding(False))
+                clsSerialize = serializer.Deserialize(sr)
+            End Using
 
             ' Count - 2 skips the trailing Nothing entry that Main saves. With 5 rows saved, the
             ' file holds 6 entries and indices 0 to 4 are read.
