@@ -53,9 +53,9 @@ Public Class ClassTagAttribute
         Dim intKindsOrder() As Integer
         Dim intKindsNext As Integer
 
-        ' A closing quote or "=" leaves an empty slot for the next token, so drop that slot if
-        ' nothing filled it.
-        If listParts.Last.intAttributeKinds = 0 Then
+        ' A closing quote leaves an empty slot for the next token, so drop that slot if nothing
+        ' filled it. The slot after "=" stays, so a missing value breaks the order.
+        If listParts.Last.intAttributeKinds = 0 AndAlso (listParts.Count < 2 OrElse listParts(listParts.Count - 2).intAttributeKinds <> 2) Then
             Dim intLastIndex As Integer = listParts.Count - 1
             listParts.RemoveAt(intLastIndex)
         End If
