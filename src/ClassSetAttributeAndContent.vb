@@ -168,7 +168,7 @@ Public Class ClassSetAttributeAndContent
 
         Dim intTmp As Integer
         For intTmp = 0 To target.Length - 1
-            If Not Char.IsLetter(target(intTmp)) Then
+            If Not Char.IsLetter(target(intTmp)) OrElse AscW(target(intTmp)) > &H7F Then
                 Return False
             End If
         Next
@@ -197,7 +197,7 @@ Public Class ClassSetAttributeAndContent
         target = target.Replace(vbTab, "")
         Dim intTmp As Integer
         For intTmp = 0 To target.Length - 1
-            If Not Char.IsLetter(target(intTmp)) Then
+            If Not Char.IsLetter(target(intTmp)) OrElse AscW(target(intTmp)) > &H7F Then
                 Return False
             End If
         Next
@@ -228,7 +228,7 @@ Public Class ClassSetAttributeAndContent
         target = target.Replace(vbTab, "")
         Dim intTmp As Integer
         For intTmp = 0 To target.Length - 1
-            If Not Char.IsLetter(target(intTmp)) Then
+            If Not Char.IsLetter(target(intTmp)) OrElse AscW(target(intTmp)) > &H7F Then
                 Return False
             End If
         Next

@@ -143,7 +143,7 @@ Public Class ClassTag
             '-----------------------------------------------------
             For pos As Integer = 0 To target.Length - 1
                 'アルファベットかどうか
-                If Not Char.IsLetter(target(pos)) Then
+                If Not Char.IsLetter(target(pos)) OrElse AscW(target(pos)) > &H7F Then
                     '文字列に文字以外のものが含まれていたので
                     'Falseを返します。
                     Return False
@@ -162,8 +162,8 @@ Public Class ClassTag
             ' Code page 932 is Shift-JIS. Single-byte characters take 1 byte and full-width ones
             ' take 2, so equal counts mean every character is single-byte: "abc" gives 3 and 3,
             ' while "ａb" gives 2 and 3 and fails. Char.IsLetter alone would accept kana, kanji and
-            ' full-width letters. Half-width katakana is single-byte here and is a letter, so it
-            ' passes.
+            ' full-width letters. Half-width katakana is single-byte here too, which is why the
+            ' loop above refuses chars beyond ASCII.
             Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(932)
             Dim lenByte = enc.GetByteCount(target)
             ' An empty string gives 0 and 0 and passes.
@@ -195,7 +195,7 @@ Public Class ClassTag
             '-----------------------------------------------------
             For pos As Integer = 0 To target.Length - 1
                 'アルファベットかどうか
-                If Not Char.IsLetter(target(pos)) Then
+                If Not Char.IsLetter(target(pos)) OrElse AscW(target(pos)) > &H7F Then
                     '文字列に文字以外のものが含まれていたので
                     'Falseを返します。
                     Return False
@@ -250,7 +250,7 @@ Public Class ClassTag
             '-----------------------------------------------------
             For pos As Integer = 0 To target.Length - 1
                 'アルファベットかどうか
-                If Not Char.IsLetter(target(pos)) Then
+                If Not Char.IsLetter(target(pos)) OrElse AscW(target(pos)) > &H7F Then
                     '文字列に文字以外のものが含まれていたので
                     'Falseを返します。
                     Return False
