@@ -1,11 +1,11 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Main writes the rule list from the main window to an XML file. Main1b reads such a file back and
-''' refills the list.
+''' FuncSaveSettings writes the rule list from the main window to an XML file. FuncLoadSettings
+''' reads such a file back and refills the list.
 ''' </summary>
 Public Class ClassSerialize
-    Public Shared Sub Main()
+    Public Shared Sub FuncSaveSettings()
 
         Dim strFilePath As String
         Dim SFD As New SaveFileDialog()
@@ -23,9 +23,9 @@ Public Class ClassSerialize
             strFilePath = SFD.FileName
 
             Dim iMaxCount = Form1.ListView1.Items.Count
-            ' VB array bounds are inclusive, so this holds iMaxCount + 1 entries and the last
-            ' stays Nothing. Main1b stops at Count - 2 to skip that trailing entry, so change both
-            ' together.
+            ' VB array bounds are inclusive, so this holds iMaxCount + 1 entries and the last stays
+            ' Nothing. FuncLoadSettings stops at Count - 2 to skip that trailing entry, so change
+            ' both together.
             Dim clsSerialize(iMaxCount) As ClassSaveXML
 
             ' If the list is empty, this loop does not run and the file holds only the single
@@ -38,8 +38,9 @@ Public Class ClassSerialize
                 clsSerialize(index).TagName = Form1.ListView1.Items(index).SubItems(1).Text
                 If Form1.ListView1.Items(index).SubItems(3).Text = "●" Then
                     ' For empty-node rows the name is stored with strEmptyTag2 replaced by
-                    ' strEmptyTag. Main1b reverses this when the flag is set. The attribute lookup
-                    ' below uses this stored form, which is the key Main1b registers.
+                    ' strEmptyTag. FuncLoadSettings reverses this when the flag is set. The
+                    ' attribute lookup below uses this stored form, which is the key
+                    ' FuncLoadSettings registers.
                     clsSerialize(index).TagName = clsSerialize(index).TagName.Replace(strEmptyTag2, strEmptyTag)
                 End If
                 If Form1.ListView1.Items(index).SubItems(2).Text = "●" Then
@@ -58,8 +59,8 @@ Public Class ClassSerialize
                     clsSerialize(index).flagRoot = False
                 End If
                 Dim strType = Form1.ListView1.Items(index).SubItems(5).Text
-                ' The column text is turned into the numeric type value. Main1b converts it back
-                ' to text for the column.
+                ' The column text is turned into the numeric type value. FuncLoadSettings converts
+                ' it back to text for the column.
                 clsSerialize(index).tagType = Form1.FuncConvertType(strType)
                 ' Blank or non-numeric limits are saved as 0.
                 If IsNumeric(Form1.ListView1.Items(index).SubItems(6).Text) Then
@@ -82,8 +83,8 @@ Public Class ClassSerialize
                     Dim AttributeCountOfCurrentTag = CurrentTagData.Count
 
                     ' ReDim (n) also makes n + 1 slots, leaving an empty last slot. With 3
-                    ' attributes each array has 4 entries, and Main1b reads only indices 0 to 2
-                    ' (Length - 1 - 1).
+                    ' attributes each array has 4 entries, and FuncLoadSettings reads only indices 0
+                    ' to 2 (Length - 1 - 1).
                     ReDim clsSerialize(index).AttributeName(AttributeCountOfCurrentTag)
                     ReDim clsSerialize(index).Type(AttributeCountOfCurrentTag)
                     ReDim clsSerialize(index).MaxLength(AttributeCountOfCurrentTag)
@@ -105,9 +106,9 @@ Public Class ClassSerialize
 
                         Dim tagRegexOptions As RegexOptions = CurrentTagData(i).regexOptions
                         ' Each option name is written with a trailing space after a leading blank,
-                        ' so IgnoreCase plus Singleline gives " IgnoreCase Singleline ". Main1b
-                        ' reads the names back with Contains, so their order and spacing do not
-                        ' matter. No name in this list contains another.
+                        ' so IgnoreCase plus Singleline gives " IgnoreCase Singleline ".
+                        ' FuncLoadSettings reads the names back with Contains, so their order and
+                        ' spacing do not matter. No name in this list contains another.
                         Dim optionsString As String = " "
                         If tagRegexOptions.HasFlag(RegexOptions.IgnoreCase) Then
                             optionsString += "IgnoreCase "
@@ -142,10 +143,10 @@ Public Class ClassSerialize
                 End If
             Next
 
-            ' The root type is the ClassSaveXML array. Main1b must use the same type to read the
-            ' file back.
+            ' The root type is the ClassSaveXML array. FuncLoadSettings must use the same type to
+            ' read the file back.
             Dim serializer As New Xml.Serialization.XmlSerializer(GetType(ClassSaveXML()))
-            ' UTF-8 without a byte order mark is used, matching the reader in Main1b.
+            ' UTF-8 without a byte order mark is used, matching the reader in FuncLoadSettings.
             Dim sw As New System.IO.StreamWriter(strFilePath, False, New System.Text.UTF8Encoding(False))
 
             'シリアル化し、XMLファイルに保存する
@@ -154,7 +155,7 @@ Public Class ClassSerialize
             sw.Close()
         End If
     End Sub
-    Public Shared Sub Main1b()
+    Public Shared Sub FuncLoadSettings()
         Dim strFilePath As String
         Dim ofd = New OpenFileDialog
         ofd.InitialDirectory = Application.StartupPath
@@ -175,8 +176,8 @@ Public Class ClassSerialize
                 clsSerialize = serializer.Deserialize(sr)
             End Using
 
-            ' Count - 2 skips the trailing Nothing entry that Main saves. With 5 rows saved, the
-            ' file holds 6 entries and indices 0 to 4 are read.
+            ' Count - 2 skips the trailing Nothing entry that FuncSaveSettings saves. With 5 rows
+            ' saved, the file holds 6 entries and indices 0 to 4 are read.
             For iXmlTagCount As Integer = 0 To clsSerialize.Count - 2
                 ' Column 0 shows a 1-based row number.
                 Form1.ListView1.Items.Add((iXmlTagCount + 1).ToString)
@@ -215,8 +216,8 @@ Public Class ClassSerialize
                     hashTagNameAndStAttribute.Add(clsSerialize(iXmlTagCount).TagName, TagData)
                 ElseIf clsSerialize(iXmlTagCount).AttributeName IsNot Nothing Then
                     Dim TagDataList As List(Of stAttribute) = New List(Of stAttribute)
-                    ' Length - 1 - 1 drops the spare last slot that Main leaves when it sizes the
-                    ' attribute arrays.
+                    ' Length - 1 - 1 drops the spare last slot that FuncSaveSettings leaves when it
+                    ' sizes the attribute arrays.
                     For iAttributeCount = 0 To clsSerialize(iXmlTagCount).AttributeName.Length - 1 - 1
                         ' stAttribute is a structure, since its fields are set on a Nothing value
                         ' without New. Each pass starts from zeroed fields.

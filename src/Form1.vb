@@ -34,7 +34,8 @@ Public Class Form1
 
     ''' <summary>
     ''' Shows the rules in csTagList, ClassTagList's built-in ones, in ListView1 and
-    ''' hashTagNameAndStAttribute, in the form that ClassSerialize reads and Main1b writes.
+    ''' hashTagNameAndStAttribute, in the form that FuncSaveSettings reads and FuncLoadSettings
+    ''' writes.
     ''' </summary>
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         For Each entry As DictionaryEntry In csTagList.hashTag
@@ -100,17 +101,17 @@ Public Class Form1
         Else
             ListView1.ListViewItemSorter = New ListViewItemComparer2(e.Column)
         End If
-        ' Setting a sorter sorts the rows once. ClassSerialize.Main1b sets rows by index right after
-        ' adding them, so no sorter stays set.
+        ' Setting a sorter sorts the rows once. ClassSerialize.FuncLoadSettings sets rows by index
+        ' right after adding them, so no sorter stays set.
         ListView1.ListViewItemSorter = Nothing
     End Sub
 
     Private Sub 設定の保存ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 設定の保存ToolStripMenuItem.Click
-        ClassSerialize.Main()
+        ClassSerialize.FuncSaveSettings()
     End Sub
 
     Private Sub 設定の読込ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 設定の読込ToolStripMenuItem.Click
-        ClassSerialize.Main1b()
+        ClassSerialize.FuncLoadSettings()
     End Sub
 
     ''' <summary>
@@ -154,7 +155,7 @@ Public Class Form1
 
     ''' <summary>
     ''' The name a row of ListView1 is stored under: strEmptyTag2 reads as strEmptyTag on
-    ''' empty-tag rows, as ClassSerialize.Main saves it.
+    ''' empty-tag rows, as ClassSerialize.FuncSaveSettings saves it.
     ''' </summary>
     Private Function FuncStoredTagName(item As ListViewItem) As String
         If item.SubItems(3).Text = "●" Then
