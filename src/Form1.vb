@@ -147,8 +147,8 @@ Public Class Form1
 
         ' ClassTag's constructor reads csTagList, so the rules are put in force before the parse.
         FuncSetTagList()
-        If Not Func0b(strText, 0) Then
-            Func0(strText, 0)
+        If Not FuncCheckWithXmlDocument(strText, 0) Then
+            FuncCheckTagByTag(strText, 0)
         End If
         FuncShowResult()
     End Sub
@@ -221,7 +221,7 @@ Public Class Form1
     ''' <summary>
     ''' Shows each record of listStrRichTextBox on a line of RichTextBox1, after its line number
     ''' in 5 digits and a space, red for an error and blue for a replacement, and lists the
-    ''' messages in RichTextBox2 after what Func0b wrote there.
+    ''' messages in RichTextBox2 after what FuncCheckWithXmlDocument wrote there.
     ''' </summary>
     Private Sub FuncShowResult()
         Dim cls1 As New classRichTextBox1

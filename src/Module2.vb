@@ -9,7 +9,7 @@ Module Module2
 
     ''' <summary>
     ''' Holds the root name from the last load. Leaving it empty turns the root match check in
-    ''' Func0b off.
+    ''' FuncCheckWithXmlDocument off.
     ''' </summary>
     Public _strRootTagName As String = ""
 
@@ -51,7 +51,7 @@ Module Module2
     ''' <param name="strText">[in]対象の文字列</param>
     ''' <param name="index">[in]何番目の呼び出しかのインデックス</param>
     ''' <param name="flagOK">[in,out]要素不足OK判定</param>
-    Function Func0b(strText As String, index As Integer, Optional ByRef flagOK As Boolean = False) As Boolean
+    Function FuncCheckWithXmlDocument(strText As String, index As Integer, Optional ByRef flagOK As Boolean = False) As Boolean
 
         Dim doc As New System.Xml.XmlDocument() ' XMLドキュメントを作成
         ' With no resolver, LoadXml does not fetch external DTDs or entities named in the text.
@@ -174,7 +174,7 @@ Module Module2
         End If
 
         '再帰関数( Recursive function ) 
-        Parse3(doc.DocumentElement)
+        ParseChildNodes(doc.DocumentElement)
 
 
         Dim csTagB3 As New ClassTagB
@@ -320,7 +320,7 @@ Module Module2
     End Function
 
     ''' <summary>
-    ''' Walks the same tree as Parse3 but adds no entries.
+    ''' Walks the same tree as ParseChildNodes but adds no entries.
     ''' </summary>
     Private Sub Parse2(node As System.Xml.XmlNode)
 
@@ -345,7 +345,7 @@ Module Module2
 
     End Sub
 
-    Private Sub Parse3(node As System.Xml.XmlNode)
+    Private Sub ParseChildNodes(node As System.Xml.XmlNode)
 
         ' This is paired with the decrement at the end, so Debug output is indented by depth. An
         ' exception inside skips the decrement.
@@ -425,7 +425,7 @@ Module Module2
                     End If
 
                     '再帰関数( Recursive function ) 
-                    Parse3(childNode)
+                    ParseChildNodes(childNode)
 
                     Dim csTagB2 As New ClassTagB
                     Dim csAttribute2 As New ClassTagAttribute
@@ -482,7 +482,7 @@ Module Module2
                     csTagB.strErr = strWole
                     csTagB.intKinds = 1  'Textタグは１
                     ' Setting this true keeps the entry out of the part-order error count in
-                    ' Func0b.
+                    ' FuncCheckWithXmlDocument.
                     csTagB.csAttribute.flagCorrectPartsOrder = True
 
                     listStrRichTextBox.Add(csTagB)

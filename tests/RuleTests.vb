@@ -145,7 +145,7 @@ Public Class RuleTests
     ''' </summary>
     Private Function UnpairedTags(strText As String) As String()
         Dispose()
-        Assert.True(Func0(strText, 0))
+        Assert.True(FuncCheckTagByTag(strText, 0))
         Return listStrRichTextBox.Where(Function(tg) tg.flagNoPairTag).Select(Function(tg) tg.strTagName).ToArray()
     End Function
 
@@ -187,11 +187,11 @@ Public Class RuleTests
     <Fact>
     Public Sub RootRuleIsCheckedBothWays()
         strRootTagName = "TreeView"
-        Assert.True(Func0b("<TreeView><node text=""a""/></TreeView>", 0))
+        Assert.True(FuncCheckWithXmlDocument("<TreeView><node text=""a""/></TreeView>", 0))
         Assert.False(flagRootError)
         Dispose()
         strRootTagName = "TreeView"
-        Assert.True(Func0b("<node text=""a""><node text=""b""/></node>", 0))
+        Assert.True(FuncCheckWithXmlDocument("<node text=""a""><node text=""b""/></node>", 0))
         Assert.True(flagRootError)
     End Sub
 End Class
