@@ -209,7 +209,7 @@ Module Module2
 
         Dim strRootTagOfRead As String = ""
 
-        Dim strRootTageOfePair As String = ""
+        Dim strRootTagOfPair As String = ""
         ' Only kinds 0 to intKindsMAX are checked and copied into arrayCs. Other kinds stop here.
         For index2 As Integer = 0 To listStrRichTextBox.Count - 1
 
@@ -228,13 +228,13 @@ Module Module2
                 If strRootTagName.Length > 0 Then
                     ' Kinds 2 to intKindsMAX / 2 are read as opening kinds and the first such name
                     ' is kept as the read root. Every closing kind above that overwrites
-                    ' strRootTageOfePair, which ends as the root's closing tag, the last in the list.
+                    ' strRootTagOfPair, which ends as the root's closing tag, the last in the list.
                     If listStrRichTextBox(index2).intKinds >= 2 AndAlso listStrRichTextBox(index2).intKinds <= intKindsMAX / 2 Then
                         If strRootTagOfRead.Length = 0 Then
                             strRootTagOfRead = listStrRichTextBox(index2).strTagName
                         End If
                     ElseIf listStrRichTextBox(index2).intKinds > intKindsMAX / 2 Then
-                        strRootTageOfePair = listStrRichTextBox(index2).strTagName
+                        strRootTagOfPair = listStrRichTextBox(index2).strTagName
 
                     End If
                 End If
@@ -260,7 +260,7 @@ Module Module2
 
                 ' The root error is set when the stored name differs from either the root's
                 ' opening or its closing tag found above.
-                If strRootTagName <> strRootTagOfRead OrElse strRootTagName <> strRootTageOfePair Then
+                If strRootTagName <> strRootTagOfRead OrElse strRootTagName <> strRootTagOfPair Then
 
                     flagRootError = True
 
