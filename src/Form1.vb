@@ -238,7 +238,7 @@ Public Class Form1
             ElseIf tg.flagReplace OrElse tg.csAttribute.flagReplace Then
                 colorLine = Color.Blue
             End If
-            FuncAddLine(cls1.RichTextBox1b2, cls1.lst, strNo & " ", If(String.IsNullOrEmpty(tg.strWole), tg.strErr, tg.strWole), colorLine)
+            FuncAddLine(cls1.RichTextBox1, cls1.lst, strNo & " ", If(String.IsNullOrEmpty(tg.strWole), tg.strErr, tg.strWole), colorLine)
 
             Dim listMessage As New List(Of String)(tg.listErrMessage)
             For Each csSet As ClassSetAttributeAndContent In tg.csAttribute.listCsSetAttributeAndContent
@@ -264,7 +264,7 @@ Public Class Form1
             FuncAddLine(cls2.RichTextBox2, cls2.lst, "", "エラーは見つかりませんでした", Color.Black)
         End If
 
-        FuncSetText(RichTextBox1, cls1.RichTextBox1b2, cls1.lst)
+        FuncSetText(RichTextBox1, cls1.RichTextBox1, cls1.lst)
         FuncSetText(RichTextBox2, cls2.RichTextBox2, cls2.lst)
     End Sub
 
@@ -376,7 +376,7 @@ Public Class classRichTextBox1Rtf
 End Class
 
 Public Class classRichTextBox1
-    Public RichTextBox1b2 As New StringBuilder
+    Public RichTextBox1 As New StringBuilder
     Public lst As New List(Of classRichTextBox1Rtf)
     Public idx As Integer
 End Class
