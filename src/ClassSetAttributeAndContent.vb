@@ -87,9 +87,8 @@ Public Class ClassSetAttributeAndContent
             Case 1 : '  numeric
                 '   check the length
                 Dim l1 As Long
-                Dim cs1 As String = strContents
                 ' Text that is not an integer, or is outside the Long range, fails the parse.
-                If Long.TryParse(cs1, l1) Then
+                If Long.TryParse(strContents, l1) Then
                     ' Bounds are inclusive: with max 100, "100" passes and "101" fails. Numeric
                     ' values get no text length check.
                     If l1 > cs.intMaxLength Then

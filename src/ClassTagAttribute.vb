@@ -56,8 +56,7 @@ Public Class ClassTagAttribute
         ' A closing quote leaves an empty slot for the next token, so drop that slot if nothing
         ' filled it. The slot after "=" stays, so a missing value breaks the order.
         If listParts.Last.intAttributeKinds = 0 AndAlso (listParts.Count < 2 OrElse listParts(listParts.Count - 2).intAttributeKinds <> 2) Then
-            Dim intLastIndex As Integer = listParts.Count - 1
-            listParts.RemoveAt(intLastIndex)
+            listParts.RemoveAt(listParts.Count - 1)
         End If
 
         ' ReDim gives Count + 2 elements, enough for the loop below, which writes indexes 0 to

@@ -1,7 +1,5 @@
 Imports System.Drawing.Imaging
 Imports System.Diagnostics
-Imports System.Resources
-Imports System.Reflection
 
 Public Class Form2
     Public Shared frm2Open As Boolean = False
@@ -17,8 +15,6 @@ Public Class Form2
     Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         '（２）アプリケーションのアイコン設定
-        Dim asm As Assembly = Assembly.GetExecutingAssembly
-        Dim rm As ResourceManager = New ResourceManager(asm.GetName.Name & ".Resource1", asm)
         Me.Icon = My.Resources.Resource1.xml_tag
 
         frm2Open = True
@@ -67,8 +63,6 @@ Public Class Form2
         strSerch = Me.ComboBox1.Text
 
         Dim intStart As Integer = 0
-        Dim intLen As Integer = Form1.RichTextBox1.Text.Length
-        Dim intEnd As Integer
 
         Dim cntFind As Integer = 0
         Dim fndStr As RichTextBoxFinds = RichTextBoxFinds.None

@@ -323,7 +323,6 @@ Module Module1
 
         Dim stk As New Generic.Stack(Of ClassTag)
         Dim arrErr As New ArrayList
-        Dim arrOK As New ArrayList
         For i As Integer = 0 To arr.Count - 1
 
             If arr(i).intKinds = 0 Or arr(i).intKinds = 1 Then
@@ -635,8 +634,6 @@ Module Module1
 
             End While
 
-
-            Dim iii2 As Integer = str.Length
 
             ' iiCount adds one per record with its parts out of order, one per attribute or
             ' content message, and one per error record.

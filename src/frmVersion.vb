@@ -31,13 +31,7 @@ Public Class frmVersion
         ' embedded PNG exactly; if it is not found the stream is Nothing and creating the Bitmap
         ' fails.
         Dim bmp As New Bitmap(info.GetManifestResourceStream(s & ".XMLタグチェッカーのアイコン画像.png"))
-        Dim icon2 As Icon
-        Dim asm As Assembly = Assembly.GetExecutingAssembly()
-
-        'リソース・マネージャを作成
-        Dim rm As New System.Resources.ResourceManager(asm.GetName().Name & ".Resource1", asm)
-        icon2 = My.Resources.Resource1.xml_tag
-        Me.Icon = icon2
+        Me.Icon = My.Resources.Resource1.xml_tag
         ' PictureBoxに表示する画像ファイルのパスを取得
         PictureBox1.Image = bmp
 
@@ -45,11 +39,8 @@ Public Class frmVersion
         ' アプリケーションバージョン、製品名、会社名（取得できない場合は""が返る）
         Dim ver As String = Application.ProductVersion
         Dim product As String = Application.ProductName
-        Dim company As String = Application.CompanyName   ' 実行ファイルに会社情報記載が無い為、改行のみ
 
         Dim asmReflect As Assembly = Assembly.GetEntryAssembly()
-        ' アプリケーション名
-        Dim asmName As AssemblyName = asmReflect.GetName()
         ' 製品名＆バージョン
         Dim copyright As String = "-"
         Dim objAttributesF As Object() = asmReflect.GetCustomAttributes(GetType(System.Reflection.AssemblyCopyrightAttribute), False)
