@@ -63,8 +63,7 @@ Public Class ClassTagList
         csNode(4).strTagName = "node"
         csNode(4).strElementName = "tag"
         csNode(4).intType = 1
-        ' This is Integer.MaxValue, so "tag" has no practical upper length.
-        csNode(4).intMaxLength = 2147483647
+        csNode(4).intMaxLength = Integer.MaxValue
         csNode(4).intMinLength = 0
         csNode(4).flagUpLowDifference = False
 
