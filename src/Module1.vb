@@ -342,7 +342,7 @@ Module Module1
             If arr(i).intKinds < intKindsErrorMAX - 3 AndAlso arr(i).strTagName(0) = "/" Then
 
                 If stk.Count > 0 Then
-                    If stk.Peek.strTagName = (arr(i).strTagName.ToString.Substring(1, (arr(i).strTagName.ToString.Length - 1))) Then
+                    If stk.Peek.strTagName = arr(i).strTagName.Substring(1, arr(i).strTagName.Length - 1) Then
 
                         stk.Pop()
                     Else
@@ -351,7 +351,7 @@ Module Module1
                         ' flagged as having no pair. Only one level is tried.
                         Dim clsTmp As ClassTag = stk.Peek
                         stk.Pop()
-                        If stk.Count > 0 AndAlso stk.Peek.strTagName = (arr(i).strTagName.ToString.Substring(1, (arr(i).strTagName.ToString.Length - 1))) Then
+                        If stk.Count > 0 AndAlso stk.Peek.strTagName = arr(i).strTagName.Substring(1, arr(i).strTagName.Length - 1) Then
                             stk.Pop()
                             arrErr.Add(clsTmp)
                             clsTmp.flagContentsError = True

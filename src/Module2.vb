@@ -367,9 +367,9 @@ Module Module2
                         Dim csAttribute As New ClassTagAttribute
                         Dim csListSetAttributeAndContent As New List(Of ClassSetAttributeAndContent)
                         Dim strWole As String = ""
-                        csTagB.strTagName = CType(childNode, System.Xml.XmlElement).Name & strEmptyTag
-                        strWole &= "<" & CType(childNode, System.Xml.XmlElement).Name
-                        For Each xa As System.Xml.XmlAttribute In CType(childNode, System.Xml.XmlElement).Attributes
+                        csTagB.strTagName = childNode.Name & strEmptyTag
+                        strWole &= "<" & childNode.Name
+                        For Each xa As System.Xml.XmlAttribute In childNode.Attributes
                             Dim csSetAttributeAndContent As New ClassSetAttributeAndContent
                             csSetAttributeAndContent.strAttributeName = xa.Name
                             csSetAttributeAndContent.strContents = xa.Value
@@ -390,9 +390,9 @@ Module Module2
                         Dim csAttribute As New ClassTagAttribute
                         Dim csListSetAttributeAndContent As New List(Of ClassSetAttributeAndContent)
                         Dim strWole As String = ""
-                        csTagB.strTagName = CType(childNode, System.Xml.XmlElement).Name
-                        strWole &= "<" & CType(childNode, System.Xml.XmlElement).Name
-                        For Each xa As System.Xml.XmlAttribute In CType(childNode, System.Xml.XmlElement).Attributes
+                        csTagB.strTagName = childNode.Name
+                        strWole &= "<" & childNode.Name
+                        For Each xa As System.Xml.XmlAttribute In childNode.Attributes
                             Dim csSetAttributeAndContent As New ClassSetAttributeAndContent
                             csSetAttributeAndContent.strAttributeName = xa.Name
                             csSetAttributeAndContent.strContents = xa.Value
