@@ -65,10 +65,10 @@ Public Class Form2
         Dim intStart As Integer = 0
 
         Dim cntFind As Integer = 0
-        Dim fndStr As RichTextBoxFinds = RichTextBoxFinds.None
+        Dim fndOptions As RichTextBoxFinds = RichTextBoxFinds.None
 
         If Me.CheckBox1.Checked = True Then
-            fndStr = RichTextBoxFinds.MatchCase
+            fndOptions = RichTextBoxFinds.MatchCase
         End If
 
         If CheckBox2.Checked = True Then
@@ -96,7 +96,7 @@ Public Class Form2
 
 
         Dim swatch As New Stopwatch
-        Dim blFlag As Boolean = False
+        Dim flagAsked As Boolean = False
         ' Highlighting is done in this off-screen box and copied back in one step after the loop.
         Dim rtbFind As New RichTextBox
         rtbFind.Multiline = True
@@ -108,7 +108,7 @@ Public Class Form2
         rtbFind.Rtf = Form1.RichTextBox1.Rtf
         Do
 
-            findStart = rtbFind.Find(strSerch, intStart, fndStr)
+            findStart = rtbFind.Find(strSerch, intStart, fndOptions)
 
             Dim lngNo As Integer
             Dim chLine As Integer
@@ -138,11 +138,11 @@ Public Class Form2
                 ' length.
                 If intStart Mod (strSerch.Length * 1000) = 0 Then Console.WriteLine("intStart = " & intStart & "／" & rtbFind.Rtf.Length)
 
-                If Not blFlag Then
-                    ' The 20-second question is asked at most once per search because blFlag stays
-                    ' set.
+                If Not flagAsked Then
+                    ' The 20-second question is asked at most once per search because flagAsked
+                    ' stays set.
                     If swatch.Elapsed.TotalSeconds > 20 Then
-                        blFlag = True
+                        flagAsked = True
                         If MessageBox.Show("検索に時間がかかっています。このまま検索を続けますか？", "確認", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then
                             ' Answering No to both questions drops every result. Answering Yes to
                             ' this one keeps what was found so far.

@@ -413,14 +413,14 @@ Module Module1
         Dim arr2 As ArrayList = arr
         ' One flag per kind from 0 to tg.hashTableTagName.Count + hashTableTagName2.Count + 1; a
         ' kind is set once the search finds nothing of it without error.
-        Dim flag2(tg.hashTableTagName.Count + 2 + hashTableTagName2.Count) As Boolean
+        Dim flagKindFinished(tg.hashTableTagName.Count + 2 + hashTableTagName2.Count) As Boolean
         ' A leading record of kind intKindsErrorMAX - 2 is dropped before pairing.
         If CType(arr2(0), ClassTag).intKinds = intKindsErrorMAX - 2 Then
             FuncDeleteFromArrayList(arr2, 0, 0)
         End If
         FuncShowArrayList(arr2)
         For i As Integer = 0 To tg.hashTableTagName.Count + hashTableTagName2.Count
-            flag2(i) = False
+            flagKindFinished(i) = False
         Next
         While True
 
@@ -428,14 +428,14 @@ Module Module1
             ' flagExit stays True only when every kind was already finished before this pass.
             Dim flagExit As Boolean = True
             For i As Integer = 0 To tg.hashTableTagName.Count + 1 + hashTableTagName2.Count
-                If flag2(i) = True Then
+                If flagKindFinished(i) = True Then
                     Continue For
                 Else
                     flagExit = False
                 End If
                 Dim flagErr As Boolean = False
                 If FuncCheckIsThereKindsFromArrayList(arr2, i, flagErr) = False And flagErr = False Then
-                    flag2(i) = True
+                    flagKindFinished(i) = True
                 ElseIf flagErr = True Then
 
                     FuncShowArrayList(arr2)
