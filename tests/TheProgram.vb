@@ -18,7 +18,10 @@ Public Module TheProgram
                 thread.SetApartmentState(ApartmentState.STA)
                 thread.IsBackground = True
                 thread.Start()
-                Do Until frmMain IsNot Nothing AndAlso frmMain.IsHandleCreated AndAlso frmMain.Visible
+                ' Under Mono the window is visible before Form1_Load has listed the rules, and an Invoke
+                ' can run inside that Load, so the wait lasts until every rule is listed.
+                Do Until frmMain IsNot Nothing AndAlso frmMain.IsHandleCreated AndAlso frmMain.Visible _
+                    AndAlso hashTagNameAndStAttribute.Count = csTagList.hashTag.Count
                     Thread.Sleep(100)
                     frmMain = Application.OpenForms.OfType(Of Form1).FirstOrDefault()
                 Loop
